@@ -146,7 +146,7 @@ Public Class frmMain
                     ReDim clsData.Posicoes(0)
                     If li.curSession >= 0 Then
                         ' This matches "Race", "Race - Grid" and any "... - Race over" variant.
-                        If Left(clsData.Sessao.SessionType, 4) = "Race" Then
+                        If Strings.Left(clsData.Sessao.SessionType, 4) = "Race" Then
                             clsData.Sessao.LapsTotal = li.sessions(li.curSession).lapsTotal
                             clsData.Sessao.LapsRemaining = li.sessions(li.curSession).lapsComplete
 
@@ -185,7 +185,7 @@ Public Class frmMain
                                     Else
                                         .BestLap = FormatarTempo(li.sessions(li.curSession).position(I).fastTime)
                                     End If
-                                    If li.sessions(li.curSession).position(I).fastTime >= 0 AndAlso li.sessions(li.curSession).position(I).fastTime < CInt(clsData.Sessao.Fastest) Then
+                                    If li.sessions(li.curSession).position(I).fastTime >= 0 AndAlso li.sessions(li.curSession).position(I).fastTime < CSng(clsData.Sessao.Fastest) Then
                                         clsData.Sessao.Fastest = li.sessions(li.curSession).position(I).fastTime
                                     End If
                                     If li.sessions(li.curSession).position(I).lastTime < 0 Then
@@ -208,8 +208,8 @@ Public Class frmMain
                                 End With
                             End If
                         Next
-                        ' Converted to text only after the loop, because the comparison above
-                        ' needs the numeric value.
+                        ' Formatted as m:ss.mmm only after the loop, because the comparison above
+                        ' reads the kept lap back as a number, to the fraction of a second.
                         clsData.Sessao.Fastest = FormatarTempo(clsData.Sessao.Fastest)
                         TimingUpdate(clsData.Posicoes, lstPanel)
                     End If
