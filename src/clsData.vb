@@ -42,6 +42,9 @@ Public Class clsData
 
     Public Shared Function CreateTiming() As String
         CreateTiming = ""
+        ' Processar replaces the shared array while it rebuilds the standings, so the rows are
+        ' read from the array as it stands now.
+        Dim Posicoes() As Listagem = clsData.Posicoes
 
         ' The session line has five fields split by ";". Each record, this one and every driver
         ' row, ends with "#!#", e.g. "Race;3;10;Track;1:45.2#!#".
@@ -78,6 +81,10 @@ Friend Class MyWebServer
         ' WebRunning must already be True, or StartListen returns at once.
         Dim th As New Threading.Thread(AddressOf Me.StartListen)
         th.Start()
+    End Sub
+
+    Public Sub [Stop]()
+        myListener.Stop()
     End Sub
 
 
@@ -121,12 +128,22 @@ Friend Class MyWebServer
 
     Public Sub StartListen()
         While clsData.WebRunning
-            ' AcceptSocket blocks, so a cleared WebRunning is only seen after the next connection
-            ' arrives.
-            Dim mySocket As Socket = myListener.AcceptSocket
+            ' AcceptSocket blocks until a connection arrives, or until Stop ends the wait.
+            Dim mySocket As Socket
+            Try
+                mySocket = myListener.AcceptSocket
+            Catch ex As SocketException
+                Exit While
+            End Try
             If mySocket.Connected Then
                 Dim bReceive As [Byte]() = New [Byte](1023) {}
-                Dim i As Integer = mySocket.Receive(bReceive, bReceive.Length, 0)
+                Dim i As Integer
+                Try
+                    i = mySocket.Receive(bReceive, bReceive.Length, 0)
+                Catch ex As SocketException
+                    ' A client that reset the connection leaves the buffer empty, so it is closed
+                    ' below without a reply.
+                End Try
                 Dim sBuffer As String = Encoding.ASCII.GetString(bReceive)
                 ' Only the first three bytes are checked, so any GET path returns the same timing
                 ' text; other requests are closed without a reply.

@@ -9,6 +9,7 @@ Public Class frmMain
     Private di As New DriverInfo
     Private li As New LapInfo
     Private ce As New CurrentWeekendEx
+    Private NewServer As MyWebServer
     Private connState As ConnectionState = ConnectionState.initializing
     Private timeOutMs As Integer = 1000 '1 second
     Private desired() As eSimDataType = {eSimDataType.kSessionInfo, _
@@ -99,6 +100,8 @@ Public Class frmMain
     ''' milliseconds 0.457 * 1000 = 457, so the result is "1:23.457".
     ''' </summary>
     Private Function FormatarTempo(ByVal Segundos As Single) As String
+        ' Rounded to the millisecond first, so that 83.9996 carries into "1:24.000".
+        Segundos = Math.Round(Segundos, 3, MidpointRounding.AwayFromZero)
         Dim minutos As Integer = (Int(Segundos) \ 60)
         Dim stringSeg As String = Format((Int(Segundos) Mod 60), "0#")
         Dim stringMs As String = Format(FormatNumber((Segundos - Int(Segundos)), 3) * 1000, "00#")
@@ -148,7 +151,7 @@ Public Class frmMain
                         ' This matches "Race", "Race - Grid" and any "... - Race over" variant.
                         If Strings.Left(clsData.Sessao.SessionType, 4) = "Race" Then
                             clsData.Sessao.LapsTotal = li.sessions(li.curSession).lapsTotal
-                            clsData.Sessao.LapsRemaining = li.sessions(li.curSession).lapsComplete
+                            clsData.Sessao.LapsRemaining = li.sessions(li.curSession).lapsTotal - li.sessions(li.curSession).lapsComplete
 
                         Else
                             clsData.Sessao.LapsTotal = "None"
@@ -186,7 +189,7 @@ Public Class frmMain
                                         .BestLap = FormatarTempo(li.sessions(li.curSession).position(I).fastTime)
                                     End If
                                     If li.sessions(li.curSession).position(I).fastTime >= 0 AndAlso li.sessions(li.curSession).position(I).fastTime < CSng(clsData.Sessao.Fastest) Then
-                                        clsData.Sessao.Fastest = li.sessions(li.curSession).position(I).fastTime
+                                        clsData.Sessao.Fastest = li.sessions(li.curSession).position(I).fastTime.ToString("R")
                                     End If
                                     If li.sessions(li.curSession).position(I).lastTime < 0 Then
                                         .LastLap = "---"
@@ -209,7 +212,8 @@ Public Class frmMain
                             End If
                         Next
                         ' Formatted as m:ss.mmm only after the loop, because the comparison above
-                        ' reads the kept lap back as a number, to the fraction of a second.
+                        ' reads the kept lap back as a number. It is kept in round-trip form, so that
+                        ' it reads back as the very same lap time.
                         clsData.Sessao.Fastest = FormatarTempo(clsData.Sessao.Fastest)
                         TimingUpdate(clsData.Posicoes, lstPanel)
                     End If
@@ -308,8 +312,8 @@ Public Class frmMain
 #Region "Webserver"
 
     ''' <summary>
-    ''' Also called on the UI thread when a broadcast starts. Any reply other than exactly "success"
-    ''' is counted as a timeout.
+    ''' Also called on the UI thread when a broadcast starts. Any reply other than exactly "success",
+    ''' and any failed request, is counted as a timeout.
     ''' </summary>
     Private Sub BroadcastPHP()
         Dim web As New System.Net.WebClient
@@ -319,10 +323,14 @@ Public Class frmMain
         data = System.Text.Encoding.UTF8.GetBytes(clsData.CreateTiming)
         data64 = Convert.ToBase64String(data)
         ' The UTF-8 timing text travels Base64-encoded in the query string together with the auth
-        ' key.
-        Dim httpRequest As String = txtAddress.Text & "?auth=" & txtAuth.Text & "&data=" & data64
+        ' key, both URL-encoded so that "+" and "/" arrive as sent.
+        Dim httpRequest As String = txtAddress.Text & "?auth=" & Uri.EscapeDataString(txtAuth.Text) & "&data=" & Uri.EscapeDataString(data64)
         Dim response As String
-        response = web.DownloadString(httpRequest)
+        Try
+            response = web.DownloadString(httpRequest)
+        Catch ex As System.Net.WebException
+            response = ""
+        End Try
         If response = "success" Then
 
             clsData.PHPBroadcasts += 1
@@ -432,15 +440,16 @@ Public Class frmMain
                 NewThread.Start()
             Else
                 clsData.WebRunning = True
-                Dim NewServer As New MyWebServer
+                NewServer = New MyWebServer
                 NewServer.Start()
 
             End If
             cmbBroadcast.Text = "Stop broadcast"
-            cmbBroadcast.Enabled = False
         Else
             clsData.PHPRunning = False
             clsData.WebRunning = False
+            ' Frees the port, so that the web server can start on it again.
+            If NewServer IsNot Nothing Then NewServer.Stop()
             ListBox2.Items.Add("Broadcast stopped")
             cmbBroadcast.Text = "Start broadcast"
         End If

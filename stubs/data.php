@@ -9,8 +9,7 @@ if (!isset($_GET['auth'], $_GET['data']) || $_GET['auth'] !== $authKey) {
     echo 'wrong authentication key';
     exit;
 }
-// The program does not URL-encode the Base64 text, so each "+" arrives as a space.
-$timing = base64_decode(str_replace(' ', '+', $_GET['data']), true);
+$timing = base64_decode($_GET['data'], true);
 if ($timing === false) {
     echo 'data is not Base64';
     exit;

@@ -128,10 +128,17 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub FastestLap_TakesAFasterLapWithinTheSameSecond()
+    Public Sub LapsAndFastestLap_CountLapsLeft_AndKeepTheFasterLapExactly()
         Job(Sub()
             Connect(Race)
-            Assert.StartsWith("Race;3;10;Test Ring;1:23.200#!#", clsData.CreateTiming())
+            Disconnect()
+            Assert.StartsWith("Race;7;10;Test Ring;1:23.200#!#", clsData.CreateTiming())
+
+            ' 100.00046 is faster than 100.0006, and is 1:40.000 to the millisecond.
+            My.Forms.frmMain = Nothing
+            Connect(Race.Replace("83.4567", "100.0006").Replace(";83.2;", ";100.00046;").Replace("84.9", "104.9"))
+            Disconnect()
+            Assert.StartsWith("Race;7;10;Test Ring;1:40.000#!#", clsData.CreateTiming())
         End Sub)
     End Sub
 
@@ -147,7 +154,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub WebServerMode_AnswersGetWithTheTiming_AndClosesOtherRequests()
+    Public Sub WebServerMode_AnswersGet_ClosesOtherRequests_AndStartsAgainAfterAStop()
         Job(Sub()
             Connect(Race)
             Disconnect()
@@ -155,6 +162,10 @@ Public Class FormTests
             frmMain.txtPort.Text = port
             frmMain.cmbBroadcast.PerformClick()
             Try
+                ' A client that resets the connection is closed, and the next one is answered.
+                Dim reset As New TcpClient("127.0.0.1", port)
+                reset.Client.LingerState = New LingerOption(True, 0)
+                reset.Client.Close()
                 Dim web As New WebClient
                 Assert.Equal(clsData.CreateTiming(), web.DownloadString("http://127.0.0.1:" & port & "/standings"))
                 Assert.Equal("*", web.ResponseHeaders("Access-Control-Allow-Origin"))
@@ -165,24 +176,27 @@ Public Class FormTests
                 End Using
                 Assert.Equal(1, clsData.Requests)
                 Assert.True(Logged("Started webserver on port " & port))
+
+                ' Stopping frees the port, so the broadcast starts on it again.
+                frmMain.cmbBroadcast.PerformClick()
+                frmMain.cmbBroadcast.PerformClick()
+                Assert.Equal(clsData.CreateTiming(), web.DownloadString("http://127.0.0.1:" & port & "/"))
             Finally
-                ' The listen loop sees the stop only when the next connection arrives.
-                clsData.WebRunning = False
-                Using New TcpClient("127.0.0.1", port)
-                End Using
+                If frmMain.cmbBroadcast.Text = "Stop broadcast" Then frmMain.cmbBroadcast.PerformClick()
             End Try
         End Sub)
     End Sub
 
     <Fact>
-    Public Sub PhpMode_PushesTheTimingToThePage_AndAWrongKeyCountsAnError()
+    Public Sub PhpMode_PushesTheTimingToThePage_CountsErrors_AndStops()
         Job(Sub()
             Dim site As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
             Directory.CreateDirectory(site)
             File.Copy(Path.Combine(AppContext.BaseDirectory, "data.php"), Path.Combine(site, "data.php"))
             Dim port As Integer = FreePort()
             Start("php", "-S", "127.0.0.1:" & port, "-t", site)
-            Connect(Race)
+            ' With this name the Base64 text holds a "+".
+            Connect(Race.Replace("Bruno", "Božena"))
             Disconnect()
             frmMain.cboMode.SelectedIndex = 0
             frmMain.txtAddress.Text = "http://127.0.0.1:" & port & "/data.php"
@@ -201,6 +215,16 @@ Public Class FormTests
                 WaitFor(Function() clsData.PHPBroadcasts >= 2)
                 frmMain.txtAuth.Text = "wrong"
                 WaitFor(Function() clsData.PHPTimeouts >= 1)
+                frmMain.cmbBroadcast.PerformClick()
+                WaitFor(Function() Logged("PHP thread stopped"))
+                Assert.Equal("Start broadcast", frmMain.cmbBroadcast.Text)
+
+                ' Nothing answers on this port, so the first push counts as an error.
+                frmMain.ListBox2.Items.Clear()
+                frmMain.txtAddress.Text = "http://127.0.0.1:" & FreePort() & "/data.php"
+                frmMain.cmbBroadcast.PerformClick()
+                Assert.Equal("1", frmMain.lblTimeouts.Text)
+                frmMain.cmbBroadcast.PerformClick()
             Finally
                 clsData.PHPRunning = False
                 WaitFor(Function() Logged("PHP thread stopped"))
