@@ -69,8 +69,6 @@ End Class
 Friend Class MyWebServer
     Private myListener As TcpListener
     Private port As Integer
-    Public Sub New()
-    End Sub
 
     Public Sub Start()
         port = frmMain.txtPort.Text
@@ -89,7 +87,7 @@ Friend Class MyWebServer
 
 
     ' This formats the HTTP response...
-    Public Sub SendHeader(ByVal sHttpVersion As String, ByVal sMIMEHeader As String, ByVal iTotBytes As Integer, ByVal sStatusCode As String, ByRef mySocket As Socket)
+    Public Sub SendHeader(ByVal sHttpVersion As String, ByVal sMIMEHeader As String, ByVal iTotBytes As Integer, ByVal sStatusCode As String, ByVal mySocket As Socket)
         Dim sBuffer As String = ""
         ' if Mime type is not provided set default to text/html
         If sMIMEHeader.Length = 0 Then
@@ -102,25 +100,22 @@ Friend Class MyWebServer
         sBuffer = sBuffer & "Access-Control-Allow-Origin: *" & vbCrLf
         sBuffer = sBuffer & "Accept-Ranges: bytes" & vbCrLf
         sBuffer = sBuffer & "Content-Length: " & iTotBytes & vbCrLf & vbCrLf
-        Dim bSendData As [Byte]() = Encoding.ASCII.GetBytes(sBuffer)
+        Dim bSendData As Byte() = Encoding.ASCII.GetBytes(sBuffer)
         SendToBrowser(bSendData, mySocket)
     End Sub
 
     ' This sends the response back to the browser
 
-    Public Sub SendToBrowser(ByVal sData As String, ByRef mySocket As Socket)
+    Public Sub SendToBrowser(ByVal sData As String, ByVal mySocket As Socket)
         SendToBrowser(Encoding.ASCII.GetBytes(sData), mySocket)
     End Sub
 
 
-    Public Sub SendToBrowser(ByVal bSendData As [Byte](), ByRef mySocket As Socket)
-        Dim numBytes As Integer = 0
+    Public Sub SendToBrowser(ByVal bSendData As Byte(), ByVal mySocket As Socket)
         Try
             ' Send errors are swallowed so that a dropped client never ends the listen loop.
             If mySocket.Connected Then
-                If (InlineAssignHelper(numBytes, mySocket.Send(bSendData, bSendData.Length, 0)) = -1) Then
-                Else
-                End If
+                mySocket.Send(bSendData, bSendData.Length, SocketFlags.None)
             End If
         Catch e As Exception
         End Try
@@ -136,10 +131,9 @@ Friend Class MyWebServer
                 Exit While
             End Try
             If mySocket.Connected Then
-                Dim bReceive As [Byte]() = New [Byte](1023) {}
-                Dim i As Integer
+                Dim bReceive As Byte() = New Byte(1023) {}
                 Try
-                    i = mySocket.Receive(bReceive, bReceive.Length, 0)
+                    mySocket.Receive(bReceive, bReceive.Length, SocketFlags.None)
                 Catch ex As SocketException
                     ' A client that reset the connection leaves the buffer empty, so it is closed
                     ' below without a reply.
@@ -152,7 +146,7 @@ Friend Class MyWebServer
                     Continue While
                 End If
                 Dim LiveTimingData As String
-                Dim bSendData As [Byte]()
+                Dim bSendData As Byte()
                 LiveTimingData = clsData.CreateTiming()
                 ' ASCII encoding turns non-ASCII characters in names into "?". Content-Length is
                 ' taken from these same bytes, so it always matches the body.
@@ -168,10 +162,5 @@ Friend Class MyWebServer
             mySocket.Close()
         End While
     End Sub
-
-    Private Shared Function InlineAssignHelper(Of T)(ByRef target As T, ByVal value As T) As T
-        target = value
-        Return value
-    End Function
 
 End Class
