@@ -298,9 +298,9 @@ Public Class frmMain
 
     Private Sub Desconectar()
 
-        ' connState > 0 means connecting or active, that is, AppBegin has succeeded, so AppEnd is
-        ' only called then. Resetting to initializing makes the next call start over.
-        If connState > 0 Then
+        ' Past initializing means connecting or active, that is, AppBegin has succeeded, so AppEnd
+        ' is only called then. Resetting to initializing makes the next call start over.
+        If connState > ConnectionState.initializing Then
             'Something has gone wrong (most likely we lost the sim) so shutdown and reinitialize.
             AppEnd()
             AddItem("Disconnected from the API", ListBox2)
