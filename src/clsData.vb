@@ -74,7 +74,7 @@ Friend Class MyWebServer
         port = frmMain.txtPort.Text
         myListener = New TcpListener(port)
         myListener.Start()
-        frmMain.ListBox2.Items.Add("Started webserver on port " & port)
+        frmMain.lstLog.Items.Add("Started webserver on port " & port)
         clsData.Requests = 0
         ' WebRunning must already be True, or StartListen returns at once.
         Dim th As New Threading.Thread(AddressOf Me.StartListen)

@@ -24,7 +24,7 @@ Partial Class frmMain
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmMain))
         Me.cmbConectar = New System.Windows.Forms.Button()
-        Me.ListBox2 = New System.Windows.Forms.ListBox()
+        Me.lstLog = New System.Windows.Forms.ListBox()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.txtDrivers = New System.Windows.Forms.TextBox()
         Me.txtTrack = New System.Windows.Forms.TextBox()
@@ -83,13 +83,13 @@ Partial Class frmMain
         Me.cmbConectar.Text = "Connect to API"
         Me.cmbConectar.UseVisualStyleBackColor = True
         '
-        'ListBox2
+        'lstLog
         '
-        Me.ListBox2.FormattingEnabled = True
-        Me.ListBox2.Location = New System.Drawing.Point(13, 24)
-        Me.ListBox2.Name = "ListBox2"
-        Me.ListBox2.Size = New System.Drawing.Size(269, 95)
-        Me.ListBox2.TabIndex = 3
+        Me.lstLog.FormattingEnabled = True
+        Me.lstLog.Location = New System.Drawing.Point(13, 24)
+        Me.lstLog.Name = "lstLog"
+        Me.lstLog.Size = New System.Drawing.Size(269, 95)
+        Me.lstLog.TabIndex = 3
         '
         'GroupBox1
         '
@@ -369,7 +369,7 @@ Partial Class frmMain
         Me.GroupBox6.Controls.Add(Me.lblSimReq)
         Me.GroupBox6.Controls.Add(Me.lblTimeouts)
         Me.GroupBox6.Controls.Add(Me.lblPHPBroad)
-        Me.GroupBox6.Controls.Add(Me.ListBox2)
+        Me.GroupBox6.Controls.Add(Me.lstLog)
         Me.GroupBox6.Controls.Add(Me.lblUpdate)
         Me.GroupBox6.Location = New System.Drawing.Point(274, 249)
         Me.GroupBox6.Name = "GroupBox6"
@@ -504,7 +504,7 @@ Partial Class frmMain
 
     End Sub
     Friend WithEvents cmbConectar As System.Windows.Forms.Button
-    Friend WithEvents ListBox2 As System.Windows.Forms.ListBox
+    Friend WithEvents lstLog As System.Windows.Forms.ListBox
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label

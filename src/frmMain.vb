@@ -242,7 +242,7 @@ Public Class frmMain
                 If AppBegin("iRacing.com Simulator", IntPtr.Zero) Then
                     'The API has been initialized.
                     connState = ConnectionState.connecting
-                    AddItem("API status: connecting...", ListBox2)
+                    AddItem("API status: connecting...", lstLog)
                 End If
             Case ConnectionState.connecting
 
@@ -261,7 +261,7 @@ Public Class frmMain
                                 SetText("Probing...", txtSession)
                                 SetText("Probing...", txtTrack)
                                 SetText("Probing...", txtDrivers)
-                                AddItem("API status: connected!", ListBox2)
+                                AddItem("API status: connected!", lstLog)
                             End If
                         End If
                     End If
@@ -303,7 +303,7 @@ Public Class frmMain
         If connState > ConnectionState.initializing Then
             'Something has gone wrong (most likely we lost the sim) so shutdown and reinitialize.
             AppEnd()
-            AddItem("Disconnected from the API", ListBox2)
+            AddItem("Disconnected from the API", lstLog)
 
         End If
         connState = ConnectionState.initializing
@@ -355,7 +355,7 @@ Public Class frmMain
             Atualizar()
             Threading.Thread.Sleep(50)
         Loop
-        AddItem("Telemetry thread stopped", ListBox2)
+        AddItem("Telemetry thread stopped", lstLog)
         Desconectar()
     End Sub
     Sub PHPUpdate()
@@ -364,14 +364,14 @@ Public Class frmMain
             ' The delay in milliseconds comes from cboPHP_SelectedIndexChanged.
             Threading.Thread.Sleep(clsData.PHPInterval)
         Loop
-        AddItem("PHP thread stopped", ListBox2)
+        AddItem("PHP thread stopped", lstLog)
     End Sub
 
     Private Sub cmbConectar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbConectar.Click
         ' The button caption doubles as the connect/disconnect state.
         If cmbConectar.Text = "Connect to API" Then
-            ListBox2.Items.Add("Starting API connection...")
-            ListBox2.SelectedIndex = ListBox2.Items.Count - 1
+            lstLog.Items.Add("Starting API connection...")
+            lstLog.SelectedIndex = lstLog.Items.Count - 1
             cmbConectar.Text = "Disconnect from API"
             clsData.ThreadRunning = True
             Dim NewThread As New Threading.Thread(AddressOf Me.ThreadUpdate)
@@ -431,7 +431,7 @@ Public Class frmMain
         If cmbBroadcast.Text = "Start broadcast" Then
             ' Index 0 is the PHP push mode. Any other index starts MyWebServer.
             If cboMode.SelectedIndex = 0 Then
-                ListBox2.Items.Add("Starting PHP broadcast each " & cboPHP.Text & "...")
+                lstLog.Items.Add("Starting PHP broadcast each " & cboPHP.Text & "...")
                 clsData.PHPTimeouts = 0
                 clsData.PHPBroadcasts = 0
                 BroadcastPHP()
@@ -450,7 +450,7 @@ Public Class frmMain
             clsData.WebRunning = False
             ' Frees the port, so that the web server can start on it again.
             If NewServer IsNot Nothing Then NewServer.Stop()
-            ListBox2.Items.Add("Broadcast stopped")
+            lstLog.Items.Add("Broadcast stopped")
             cmbBroadcast.Text = "Start broadcast"
         End If
     End Sub

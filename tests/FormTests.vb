@@ -55,7 +55,7 @@ Public Class FormTests
     End Sub
 
     Private Shared Function Logged(ByVal line As String) As Boolean
-        Return frmMain.ListBox2.Items.Contains(line)
+        Return frmMain.lstLog.Items.Contains(line)
     End Function
 
     Private Shared Function FreePort() As Integer
@@ -85,9 +85,9 @@ Public Class FormTests
     Private Shared Sub Disconnect()
         frmMain.cmbConectar.PerformClick()
         WaitFor(Function() Logged("Telemetry thread stopped"))
-        Dim log As List(Of String) = frmMain.ListBox2.Items.Cast(Of String).ToList()
+        Dim log As List(Of String) = frmMain.lstLog.Items.Cast(Of String).ToList()
         If log.LastIndexOf("API status: connecting...") > log.LastIndexOf("Disconnected from the API") Then
-            WaitFor(Function() frmMain.ListBox2.Items(frmMain.ListBox2.Items.Count - 1).Equals("Disconnected from the API"))
+            WaitFor(Function() frmMain.lstLog.Items(frmMain.lstLog.Items.Count - 1).Equals("Disconnected from the API"))
         End If
     End Sub
 
@@ -220,7 +220,7 @@ Public Class FormTests
                 Assert.Equal("Start broadcast", frmMain.cmbBroadcast.Text)
 
                 ' Nothing answers on this port, so the first push counts as an error.
-                frmMain.ListBox2.Items.Clear()
+                frmMain.lstLog.Items.Clear()
                 frmMain.txtAddress.Text = "http://127.0.0.1:" & FreePort() & "/data.php"
                 frmMain.cmbBroadcast.PerformClick()
                 Assert.Equal("1", frmMain.lblTimeouts.Text)
